@@ -1,0 +1,4 @@
+Namespace POSControl
+    Public Class CDBUtil
+    End Class
+End Namespace

@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Net
 Imports System.Net.Http
 Imports System.Text.RegularExpressions
 Imports Xunit
@@ -51,5 +52,18 @@ Public Class ImportVendorTests
         Assert.Contains("<input type=""file"" name=""FileUpload1""", page)
         Assert.Contains("<pre id=""myTable""></pre>", page)
         Assert.DoesNotContain("id=""GridView1""", page)
+    End Sub
+
+    <Theory>
+    <InlineData("members.xlsx")>
+    <InlineData("members.xls")>
+    Public Sub UploadShowsTheRowsAndLogsTheirInserts(ByVal workbook As String)
+        Dim page = Server.Post(workbook)
+        Assert.Contains("<td>O&#39;Brien</td><td>G2</td>", page)
+        Dim inserts = WebUtility.HtmlDecode(Regex.Match(page, "<pre id=""myTable"">([^<]*)</pre>").Groups(1).Value)
+        Dim values = Regex.Replace(inserts, "insert into members_PonitoCard\(MemberID,GUID,MemberCode,MemberGroupCode\)VALUES|'[-0-9a-f]{36}',", "")
+        Assert.Equal("(74050002,'M001','G1');" & vbCrLf & "(74050003,'O\'Brien','G2');" & vbCrLf & "(74050004,'M003','G1');" & vbCrLf, values)
+        Dim log = Path.Combine(Server.Root, "C:\Users\appuser\Documents\Ixrimex\", "FormatImportMember_SysariaPonitoCard_02.txt")
+        Assert.Contains(inserts, File.ReadAllText(log))
     End Sub
 End Class

@@ -19,8 +19,9 @@ Partial Public Class Inventory_ImportVendor
         Dim connString As String = ""
         If FileUpload1.HasFile Then
             Dim fileName As String = System.IO.Path.GetFileName(FileUpload1.PostedFile.FileName)
-            Dim extension As String = System.IO.Path.GetExtension(FileUpload1.PostedFile.FileName)
-            Dim path As String = Server.MapPath("~/App_Data/" & fileName)
+            Dim extension As String = System.IO.Path.GetExtension(FileUpload1.PostedFile.FileName).ToLower()
+            If extension <> ".xls" AndAlso extension <> ".xlsx" Then Exit Sub
+            Dim path As String = Server.MapPath("~/App_Data/" & Guid.NewGuid.ToString & extension)
             FileUpload1.SaveAs(path)
             'Connection String to Excel Workbook
             If extension = ".xls" Then    'Excel 97-03
@@ -36,12 +37,15 @@ Partial Public Class Inventory_ImportVendor
             Dim adapter As New OleDbDataAdapter(cmd)
             Dim dt As New DataTable()
             cnx.Open()
-            Dim Schema As DataTable = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, Nothing)
-            Dim sheetName As String = Schema.Rows(0)("Table_Name").ToString()
-            cmd.CommandText = "SELECT * FROM [" & sheetName & "]"
-            adapter.SelectCommand = cmd
-            adapter.Fill(dt)
-            cnx.Close()
+            Try
+                Dim Schema As DataTable = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, Nothing)
+                Dim sheetName As String = Schema.Rows(0)("Table_Name").ToString()
+                cmd.CommandText = "SELECT * FROM [" & sheetName & "]"
+                adapter.SelectCommand = cmd
+                adapter.Fill(dt)
+            Finally
+                cnx.Close()
+            End Try
             GridView1.DataSource = dt
             GridView1.DataBind()
 

@@ -46,17 +46,20 @@ End Class
 Public Class ImportVendorTests
     Implements IClassFixture(Of Server)
 
-    <Fact>
-    Public Sub UploadWithNoFileShowsTheEmptyForm()
-        Dim page = Server.Post(Nothing)
+    <Theory>
+    <InlineData(Nothing)>
+    <InlineData("Tests.vbproj")>
+    Public Sub UploadWithNoWorkbookShowsTheEmptyForm(ByVal upload As String)
+        Dim page = Server.Post(upload)
         Assert.Contains("<input type=""file"" name=""FileUpload1""", page)
         Assert.Contains("<pre id=""myTable""></pre>", page)
         Assert.DoesNotContain("id=""GridView1""", page)
+        Assert.Empty(Directory.GetFiles(Path.Combine(Server.Root, "src/App_Data"), "*.vbproj"))
     End Sub
 
     <Theory>
     <InlineData("members.xlsx")>
-    <InlineData("members.xls")>
+    <InlineData("members.XLS")>
     Public Sub UploadShowsTheRowsAndLogsTheirInserts(ByVal workbook As String)
         Dim page = Server.Post(workbook)
         Assert.Contains("<td>O&#39;Brien</td><td>G2</td>", page)

@@ -18,7 +18,6 @@ Partial Public Class Inventory_ImportVendor
 
         Dim connString As String = ""
         If FileUpload1.HasFile Then
-            Dim fileName As String = System.IO.Path.GetFileName(FileUpload1.PostedFile.FileName)
             Dim extension As String = System.IO.Path.GetExtension(FileUpload1.PostedFile.FileName).ToLower()
             If extension <> ".xls" AndAlso extension <> ".xlsx" Then Exit Sub
             Dim path As String = Server.MapPath("~/App_Data/" & Guid.NewGuid.ToString & extension)

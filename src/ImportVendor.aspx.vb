@@ -50,13 +50,13 @@ Partial Public Class Inventory_ImportVendor
 
             Dim sqlStr As New System.Text.StringBuilder
             Dim i As Integer = 0
-            Dim k As String = ""
+            Dim memberGuid As String = ""
             Dim MemberID As Integer = 74050001
             For i = 0 To dt.Rows.Count - 1
-                k = Guid.NewGuid.ToString
+                memberGuid = Guid.NewGuid.ToString
                 MemberID += 1
                 sqlStr.Append("insert into members_PonitoCard(MemberID,GUID,MemberCode,MemberGroupCode)")
-                sqlStr.Append("VALUES(" & MemberID & ",'" & k.ToString & "','" & MySql.Data.MySqlClient.MySqlHelper.EscapeString(dt.Rows(i)("MemberCode").ToString()) & "','" & MySql.Data.MySqlClient.MySqlHelper.EscapeString(dt.Rows(i)("MemberGroupCode").ToString()) & "');")
+                sqlStr.Append("VALUES(" & MemberID & ",'" & memberGuid & "','" & MySql.Data.MySqlClient.MySqlHelper.EscapeString(dt.Rows(i)("MemberCode").ToString()) & "','" & MySql.Data.MySqlClient.MySqlHelper.EscapeString(dt.Rows(i)("MemberGroupCode").ToString()) & "');")
                 sqlStr.Append(vbCrLf)
 
             Next
